@@ -60,6 +60,15 @@ Namespace System.Data.OracleClient
             mParameters = New OracleParameterCollection(mcmd.Parameters)
         End Sub
 
+        Public Property CommandText As String
+            Get
+                Return mcmd.CommandText
+            End Get
+            Set(ByVal value As String)
+                mcmd.CommandText = value
+            End Set
+        End Property
+
         Public ReadOnly Property Parameters As OracleParameterCollection
             Get
                 Return mParameters
