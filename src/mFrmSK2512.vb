@@ -493,7 +493,9 @@ Public Class mFrmSK2512
         '  開始処理
         gFrmプリント範囲.ShowDialog()
         ' ShowDialog above blocks for the whole session; closing this form afterwards ends
-        ' Application.Run and with it the program.
+        ' Application.Run and with it the program. Mono ignores Close on a disabled form, so the
+        ' designer's Enabled = False is lifted first.
+        Me.Enabled = True
         Me.Close()
 
     End Sub
