@@ -317,6 +317,14 @@ Public Class Frmプリント範囲
 
     End Sub
 
+    '終了 (F1・閉じる) は入力エラーがあっても閉じる
+    Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+
+        e.Cancel = False
+        MyBase.OnFormClosing(e)
+
+    End Sub
+
     Private Sub btnGroup_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
 
         Dim intTag As Integer = CInt(sender.Tag)
