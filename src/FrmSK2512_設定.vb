@@ -72,7 +72,7 @@ Public Class FrmSK2512_設定
                 serializer.Serialize(sw, objXml)
             End Using
         End If
-        Me.Close()
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 

@@ -345,8 +345,11 @@ Public Class Frmプリント範囲
 
     Private Sub txt_Enter(ByVal sender As Object, ByVal e As EventArgs)
 
-        CntFP.mcntFPstrMsg = gudt項目Data(CInt(sender.Tag) \ 10).mstrMemo1.Trim
-        CntFP.cntsubFP_Disp(5)
+        'エラーで戻ったときはエラーのメッセージを残す
+        If mblnERR_On = False Then
+            CntFP.mcntFPstrMsg = gudt項目Data(CInt(sender.Tag) \ 10).mstrMemo1.Trim
+            CntFP.cntsubFP_Disp(5)
+        End If
         RaiseEvent Frmプリント範囲_Got(fncCode(sender))
 
     End Sub

@@ -107,11 +107,20 @@ Public Class Frm集計明細
     End Sub
 
     '-------------------------------------------------------------------------------
-    '   機能      :集計実行 (表示後)
+    '   機能      :表示のたびに集計を実行する (Shown は最初の表示だけのため)
     '-------------------------------------------------------------------------------
-    Protected Overrides Sub OnShown(ByVal e As EventArgs)
+    Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
 
-        MyBase.OnShown(e)
+        MyBase.OnVisibleChanged(e)
+        If Me.Visible Then Me.BeginInvoke(New MethodInvoker(AddressOf sub集計))
+
+    End Sub
+
+    '-------------------------------------------------------------------------------
+    '   機能      :集計実行
+    '-------------------------------------------------------------------------------
+    Private Sub sub集計()
+
         mblnCancel = False
         gblnCancel = False
         Me.Refresh()
@@ -131,7 +140,8 @@ Public Class Frm集計明細
         End If
         Application.DoEvents()
         If mblnCancel Then gblnCancel = True
-        Me.Close()
+        'キーから開いたとき Mono は Close では閉じないため DialogResult で閉じる
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 

@@ -74,7 +74,8 @@ Public Class mFrmRptPrint
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
-        Me.Close()
+        'キーから開いたとき Mono は Close では閉じないため DialogResult で閉じる
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 
@@ -316,7 +317,7 @@ Public Class mFrmRptPrint
         btn閉.Text = "閉じる"
         AddHandler btn前.Click, Sub() subページ移動(-1)
         AddHandler btn次.Click, Sub() subページ移動(1)
-        AddHandler btn閉.Click, Sub() Me.Close()
+        AddHandler btn閉.Click, Sub() Me.DialogResult = DialogResult.Cancel
         pnl.Controls.AddRange({btn前, btn次, mlblPage, btn閉})
         mppc.Dock = DockStyle.Fill
         mppc.Document = mobjDoc
