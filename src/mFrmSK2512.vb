@@ -1886,7 +1886,8 @@ Err_Proc:
     '-------------------------------------------------------------------------------
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
         ' Handles function keys from the dialog: 17 settings, 1 end, 5 preview, 6 immediate print,
-        ' 7 PDF, 8 CSV. The report form is created once per call and shown at most once.
+        ' 7 PDF, 8 CSV. The report form is created once per call, shown at most once and disposed
+        ' after it closes.
         Dim frm As New mFrmRptPrint
         Dim intRet As Integer
         Dim blnRetCode As Boolean
@@ -1905,6 +1906,7 @@ Err_Proc:
                     Dim subfrm As FrmSK2512_設定
                     subfrm = New FrmSK2512_設定
                     subfrm.ShowDialog()
+                    subfrm.Dispose()
                     subfrm = Nothing
                     .CntFP.cntsubFP_Disp(1)
                 Case 1
@@ -1926,6 +1928,7 @@ Err_Proc:
                             ' print, 3 PDF.
                             gintPrintType = 1
                             frm.ShowDialog()
+                            frm.Dispose()
                             frm = Nothing
                         End If
 
@@ -1950,6 +1953,7 @@ Err_Proc:
                             gFrmプリント範囲.CntFP.Refresh()
 
                             frm.ShowDialog()
+                            frm.Dispose()
                             frm = Nothing
 
                             With gobjCommDB
@@ -1986,6 +1990,7 @@ Err_Proc:
 
                                 gintPrintType = 3
                                 frm.ShowDialog()
+                                frm.Dispose()
                                 frm = Nothing
                             End If
                         Else
