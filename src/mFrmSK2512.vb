@@ -1231,7 +1231,6 @@ Public Class mFrmSK2512
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
 
-        Dim strFile_Name As String
         Dim intRetCode As Integer
 
         With gobjCommDB
@@ -1256,7 +1255,6 @@ Public Class mFrmSK2512
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
-        strFile_Name = gobjCommDB.mstrCSV_Write_File_Name
         intRetCode = gobjCommDB.mintCSV_Write_Status
         Select Case intRetCode
             Case 0  'OK
@@ -1410,8 +1408,6 @@ Public Class mFrmSK2512
 
         Dim strCSV_Line As String
 
-        Dim int明細件数 As Integer
-        Dim decパーセント As Decimal
         Dim rowWork As DataRow
 
         int最大行数 = gdtbMain.Rows.Count
@@ -1702,7 +1698,6 @@ Err_Proc:
         ' Merges one aggregate row into gdtbMain by department; Rows.Find needs the BUMON primary
         ' key set in subMainDataTable_Set.
         Dim rowFind As DataRow
-        Dim rowMain As DataRow
         Dim AaryKey(0) As Object
 
         ' The department is kept in gItemData, which subMain_Insert reads, so the two must run in
@@ -1759,7 +1754,6 @@ Err_Proc:
     '-------------------------------------------------------------------------------
     Private Sub subMain_Update(ByVal rowFind As DataRow, ByVal dRow As DataRow)
 
-        Dim decRankJyun As Decimal
         Dim decUriKin As Decimal
         Dim intHkKbn As Integer
         Dim decWk_HKin As Decimal
@@ -3067,7 +3061,6 @@ Err_Proc:
 
         ' Chooses the PDF file through the same common file dialog as CSV. It always starts in the
         ' configured PDF folder and returns the dialog status, which the caller compares with 0.
-        Dim strFile_Name As String
         Dim intRetCode As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -3080,7 +3073,6 @@ Err_Proc:
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFile_Name = gobjCommDB.mstrCSV_Write_File_Name
         intRetCode = gobjCommDB.mintCSV_Write_Status
         Select Case intRetCode
             Case 0  'OK
@@ -3144,8 +3136,6 @@ Err_Proc:
         Dim int売日付終 As Long
         Dim strStartDate As String
         Dim strEndDate As String
-        Dim strSSDate As String
-        Dim Aryws() As String
         Dim strSort As String
 
         strSort = " BUMON "
