@@ -737,11 +737,10 @@ Public Class mFrmSK2512
     '   機能      :チェックボックス項目データ作成
     '   返り値    :なし
     '------------------------------------------------------------------------------
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal int As Integer)
 
         ' CBool accepts "1" and "0" as well as True and False text, but throws on blank, so every
         ' flag field must be filled.
-        Dim int As Integer = intI
         gudtチェックボックス項目Data(int).mintFlag = CInt(strData(1))
         gudtチェックボックス項目Data(int).mstrGbxNm = strData(2)
         gudtチェックボックス項目Data(int).mintLocationX = CInt(strData(3))
@@ -786,9 +785,8 @@ Public Class mFrmSK2512
     ''' <summary>
     ''' Same field layout as the checkbox records, stored in the radio definitions.
     ''' </summary>
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal int As Integer)
 
-        Dim int As Integer = intI
         gudtラジオボックス項目Data(int).mintFlag = CInt(strData(1))
         gudtラジオボックス項目Data(int).mstrGbxNm = strData(2)
         gudtラジオボックス項目Data(int).mintLocationX = CInt(strData(3))
@@ -834,11 +832,10 @@ Public Class mFrmSK2512
     '   機能      :各項目データ作成
     '   返り値    :なし
     '------------------------------------------------------------------------------
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal int As Integer)
 
-        ' Converts one item record into slot intI; a missing field or non-numeric number field
+        ' Converts one item record into slot int; a missing field or non-numeric number field
         ' throws and is caught by the reader's handler.
-        Dim int As Integer = intI
         gudt項目Data(int).mstrName = strData(1)
         gudt項目Data(int).mintFlag = CInt(strData(2))
         gudt項目Data(int).mintKey = CInt(strData(3))
@@ -861,7 +858,7 @@ Public Class mFrmSK2512
 
         ' Index 16 keeps its bounds as text, with To trimmed. Every other record must have numeric
         ' InitFrom and InitTo, because CLng throws on blank.
-        If intI = 16 Then
+        If int = 16 Then
             gudt項目Data(int).mstrInitFrom = strData(13)
             gudt項目Data(int).mstrInitTo = strData(14).Trim
         Else
@@ -906,9 +903,8 @@ Public Class mFrmSK2512
     ''' <summary>
     ''' Copies fields 1 to 30 of one header record; a shorter record throws.
     ''' </summary>
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal int As Integer)
 
-        Dim int As Integer = intI
         gudt帳票ヘッダー項目Data(int).mstrHeaderNm1 = strData(1)
         gudt帳票ヘッダー項目Data(int).mstrHeaderNm2 = strData(2)
         gudt帳票ヘッダー項目Data(int).mstrHeaderNm3 = strData(3)
@@ -2168,16 +2164,12 @@ Err_Proc:
 
         Dim int As Integer
         Dim int行数 As Integer
-        Dim wk_Rank_A As Integer
-        Dim wk_Rank_B As Integer
 
         Dim rowWork As DataRow
         Dim strSort As String
         Dim dtbSUB As DataTable
 
         strSort = ""
-        wk_Rank_A = CInt(gintRank_A)
-        wk_Rank_B = CInt(gintRank_B)
 
         Select Case gintRbn1_Type
 
@@ -2214,8 +2206,8 @@ Err_Proc:
 
         End Select
 
-        decRank_A_Kin = decItemSou * wk_Rank_A / 100
-        decRank_B_Kin = decItemSou * wk_Rank_B / 100
+        decRank_A_Kin = decItemSou * gintRank_A / 100
+        decRank_B_Kin = decItemSou * gintRank_B / 100
        
         '-------------------------------
         '   データソート
@@ -2316,8 +2308,6 @@ Err_Proc:
 
         Dim int As Integer
         Dim int行数 As Integer
-        Dim wk_Rank_A As Integer
-        Dim wk_Rank_B As Integer
 
         Dim rowWork As DataRow
         Dim strSort As String
@@ -2325,8 +2315,6 @@ Err_Proc:
         Dim dtbSub As DataTable
 
         strSort = ""
-        wk_Rank_A = CInt(gintRank_A)
-        wk_Rank_B = CInt(gintRank_B)
 
         Select Case gintRbn3_Type
 
@@ -2364,8 +2352,8 @@ Err_Proc:
 
         End Select
 
-        decRank_A_kin = decItemSou * wk_Rank_A / 100
-        decRank_B_kin = decItemSou * wk_Rank_B / 100
+        decRank_A_kin = decItemSou * gintRank_A / 100
+        decRank_B_kin = decItemSou * gintRank_B / 100
 
         '-------------------------------
         '   データソート
@@ -3299,7 +3287,7 @@ Err_Proc:
 
         If blnRet = True Then
 
-            mdecRec_Cnt = CDec(gdtbMain.Rows.Count)
+            mdecRec_Cnt = gdtbMain.Rows.Count
 
             ' Seeded departments count as rows, so this is reached only when both the master and
             ' the aggregate returned nothing.
