@@ -121,7 +121,7 @@ Public Module ModSK2512_Main
     '   機能      :起動パラメータ(Command)
     '-------------------------------------------------------------------------------
     Public Structure CommandData
-        Dim mstrConnand As String
+        Dim mstrCommand As String
     End Structure
 
     '-------------------------------------------------------------------------------

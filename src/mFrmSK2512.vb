@@ -512,10 +512,10 @@ Public Class mFrmSK2512
 
         ' The first command-line item selects the processing type. Empty means 0, and Val reads
         ' only a leading number, so "3x" gives 3 and "x" gives 0.
-        If gudtCommandData(1).mstrConnand = "" Then
+        If gudtCommandData(1).mstrCommand = "" Then
             gint処理タイプ = 0
         Else
-            gint処理タイプ = Val(gudtCommandData(1).mstrConnand)
+            gint処理タイプ = Val(gudtCommandData(1).mstrCommand)
         End If
 
     End Sub
@@ -886,15 +886,15 @@ Public Class mFrmSK2512
         For ii = 0 To strData.GetUpperBound(0)
             Select Case ii
                 Case 0
-                    gudtCommandData(1).mstrConnand = strData(0)
+                    gudtCommandData(1).mstrCommand = strData(0)
                 Case 1
-                    gudtCommandData(2).mstrConnand = strData(1)
+                    gudtCommandData(2).mstrCommand = strData(1)
                 Case 2
-                    gudtCommandData(3).mstrConnand = strData(2)
+                    gudtCommandData(3).mstrCommand = strData(2)
                 Case 3
-                    gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(4).mstrCommand = strData(3)
                 Case 4
-                    gudtCommandData(5).mstrConnand = strData(4)
+                    gudtCommandData(5).mstrCommand = strData(4)
             End Select
         Next
 
@@ -1496,12 +1496,12 @@ Public Class mFrmSK2512
 
 
         ' The total row must come before the share row, which reads the same totals.
-        If FncCSV_Total_Writr() = False Then
+        If FncCSV_Total_Write() = False Then
             fncCSV_Write_Item = False
             GoTo Err_Proc
         End If
 
-        If FncCSV_Kousei_Writr() = False Then
+        If FncCSV_Kousei_Write() = False Then
             fncCSV_Write_Item = False
             GoTo Err_Proc
         End If
@@ -1519,7 +1519,7 @@ Err_Proc:
     ''' Total row: an empty code column, a fixed label, then the seven sales and gross-profit pairs
     ''' rounded to whole numbers.
     ''' </summary>
-    Private Function FncCSV_Total_Writr() As Boolean
+    Private Function FncCSV_Total_Write() As Boolean
 
         Dim blnRetCode As Boolean
         Dim strCSV_Line As String
@@ -1556,7 +1556,7 @@ Err_Proc:
     ''' Share row: each group's sales and gross profit as a percentage of the grand totals, two
     ''' decimals. E.g. group sales 250,000 of 1,000,000 give 25.00.
     ''' </summary>
-    Private Function FncCSV_Kousei_Writr() As Boolean
+    Private Function FncCSV_Kousei_Write() As Boolean
 
         Dim blnRetCode As Boolean
         Dim int As Integer
@@ -1689,27 +1689,27 @@ Err_Proc:
     '   機能説明  :メイン処理----
     '   備考      :
     '-------------------------------------------------------------------------------
-    Private Sub subRowData_Syori(ByVal intTYpe As Integer, ByVal dROW As DataRow)
+    Private Sub subRowData_Syori(ByVal intType As Integer, ByVal dRow As DataRow)
 
         ' Merges one aggregate row into gdtbMain by department; Rows.Find needs the BUMON primary
         ' key set in subMainDataTable_Set.
         Dim rowFind As DataRow
-        Dim AaryKey(0) As Object
+        Dim AryKey(0) As Object
 
         ' The department is kept in gItemData, which subMain_Insert reads, so the two must run in
         ' this order.
-        gItemData.intBUMON = CInt(dROW.Item("GBUMON"))
+        gItemData.intBUMON = CInt(dRow.Item("GBUMON"))
 
-        AaryKey(0) = gItemData.intBUMON
-        rowFind = gdtbMain.Rows.Find(AaryKey)
+        AryKey(0) = gItemData.intBUMON
+        rowFind = gdtbMain.Rows.Find(AryKey)
 
         'メインに追加
         If rowFind Is Nothing Then
             'メインにない ---> 追加
-            Call subMain_Insert(intTYpe, dROW)
+            Call subMain_Insert(intType, dRow)
         Else
             '部門追加
-            Call subMain_Update(rowFind, dROW)
+            Call subMain_Update(rowFind, dRow)
 
         End If
 
@@ -1974,7 +1974,7 @@ Err_Proc:
 
                             ' The PDF target file is chosen before the report form opens; only
                             ' status 0 continues to the report.
-                            intRet = subPDFFile_Out()
+                            intRet = fncPDFFile_Out()
 
                             If intRet = 0 Then
 
@@ -3045,7 +3045,7 @@ Err_Proc:
     '   機能説明  :
     '   備考      :
     '-------------------------------------------------------------------------------
-    Private Function subPDFFile_Out() As Integer
+    Private Function fncPDFFile_Out() As Integer
 
         ' Chooses the PDF file through the same common file dialog as CSV. It always starts in the
         ' configured PDF folder and returns the dialog status, which the caller compares with 0.
@@ -3120,8 +3120,8 @@ Err_Proc:
         ' aggregate, sort by department, count. Returns False as soon as a step fails or the
         ' aggregate is cancelled.
         Dim blnRet As Boolean
-        Dim int売日付始 As Long
-        Dim int売日付終 As Long
+        Dim lng売日付始 As Long
+        Dim lng売日付終 As Long
         Dim strStartDate As String
         Dim strEndDate As String
         Dim strSort As String
@@ -3221,19 +3221,19 @@ Err_Proc:
                 Call sub集計明細_共通項目作成()
 
                 '売日付発生項目有りの場合
-                int売日付始 = CLng(Replace(gFrmプリント範囲.txt年月日２From.Text, "/", ""))
+                lng売日付始 = CLng(Replace(gFrmプリント範囲.txt年月日２From.Text, "/", ""))
                 ' CLng throws on empty text here, unlike the Val used for the first period.
-                int売日付終 = CLng(Replace(gFrmプリント範囲.txt年月日２To.Text, "/", ""))
+                lng売日付終 = CLng(Replace(gFrmプリント範囲.txt年月日２To.Text, "/", ""))
 
                 ' Record 21 is the sales period; a full range 0 to 99999999 adds no date filter.
                 If gudt項目Data(21).mintFlag = 1 Then
-                    If int売日付始 = 0 And _
-                       int売日付終 >= 99999999 Then
+                    If lng売日付始 = 0 And _
+                       lng売日付終 >= 99999999 Then
                         'すべて
                     Else
                         .gPara基本(1).blnWhereFlag = True
-                        .gPara基本(1).lngFrom = int売日付始
-                        .gPara基本(1).lngTo = int売日付終
+                        .gPara基本(1).lngFrom = lng売日付始
+                        .gPara基本(1).lngTo = lng売日付終
 
                     End If
 
