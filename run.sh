@@ -16,7 +16,7 @@ bash stubs/pg_start.sh
 bash stubs/cups_start.sh
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:99
-  pgrep -f "Xvfb :99" >/dev/null || (Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
+  pgrep -f "Xvfb :99" >/dev/null || (rm -f /tmp/.X99-lock /tmp/.X11-unix/X99; Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
   sleep 1
 fi
 export MONO_IOMAP=all

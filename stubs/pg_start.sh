@@ -9,7 +9,10 @@ if ! ls /usr/lib/postgresql/*/bin/postgres >/dev/null 2>&1; then
 fi
 ver=$(ls /usr/lib/postgresql | sort -n | tail -1)
 if ! pg_lsclusters -h | grep -q "^$ver main"; then pg_createcluster "$ver" main >/dev/null; fi
-pg_ctlcluster "$ver" main start 2>/dev/null || true
+if ! pg_lsclusters -h | grep -q "^$ver main .*online"; then
+  rm -f /var/run/postgresql/.s.PGSQL.*  # 止まった前回のサーバーが残したソケットとロック
+  pg_ctlcluster "$ver" main start 2>/dev/null || true
+fi
 for i in $(seq 1 30); do su postgres -c "psql -qAtc 'select 1'" >/dev/null 2>&1 && break; sleep 1; done
 psql_su() { su postgres -c "psql -v ON_ERROR_STOP=1 -qAt $*"; }
 if [ "${1:-}" = "--reset" ]; then psql_su "-c 'DROP DATABASE IF EXISTS sk2512'"; fi
